@@ -103,6 +103,9 @@ namespace briroNex
             this.communicator.aircraftMessageDelegate = null;
             this.communicator.disconnectDelegate = null;
             this.vrsReceiver.disconnectDelegate = null;
+            // Ends the serial and sender threads, so that closing the window ends the program.
+            this.communicator.Dispose();
+            this.vrsReceiver.disconnect();
         }
         private void InitializeComponent()
         {

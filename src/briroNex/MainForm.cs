@@ -195,6 +195,37 @@ namespace briroNex
             return result;
         }
 
+        /// <summary>
+        /// Merges a report from the communicator's thread into aircraftList on the UI thread,
+        /// shows the list one row an aircraft, and queues the report for Virtual Radar Server.
+        /// </summary>
+        private void processAircraft(Aircraft aircraft)
+        {
+            if (this.aircraftDGV.InvokeRequired)
+            {
+                this.aircraftDGV.BeginInvoke(new AircraftMessageDelegate(this.processAircraft), new object[]
+                {
+                aircraft
+                });
+                return;
+            }
+            Aircraft? known = (Aircraft?)this.aircraftList[aircraft];
+            if (known == null)
+            {
+                this.aircraftList.Add(aircraft, aircraft);
+            }
+            else
+            {
+                known.updateAircraft(aircraft);
+            }
+            this.aircraftDGV.Rows.Clear();
+            foreach (Aircraft item in this.aircraftList.Values)
+            {
+                this.aircraftDGV.Rows.Add(this.rowStringFromAircraft(item));
+            }
+            this.vrsReceiver.addAircraftToQueue(aircraft);
+        }
+
         private void startButton_Click(object sender, EventArgs e)
         {
             string text = this.comComboBox.Text;

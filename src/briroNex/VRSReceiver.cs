@@ -138,6 +138,38 @@ internal partial class VRSReceiver
         }
     }
 
+    /// <summary>
+    /// Writes the queued messages in order until disconnect cancels it. A failed write means
+    /// Virtual Radar Server is gone: the client is closed so that connect connects again, and the
+    /// disconnect is reported. What is left queued is dropped.
+    /// </summary>
+    private void threadMain()
+    {
+        while (!shouldCancelThread)
+        {
+            if (!dataQueue.TryDequeue(out byte[]? data))
+            {
+                Thread.Sleep(10);
+                continue;
+            }
+
+            try
+            {
+                stream!.Write(data, 0, data.Length);
+            }
+            catch (Exception)
+            {
+                disconnectDetected = true;
+                client?.Close();
+                client = null;
+                sendDisconnectMessage();
+                break;
+            }
+        }
+
+        clearQueue();
+    }
+
     public void sendDisconnectMessage()
     {
         if (this.disconnectDelegate != null)
