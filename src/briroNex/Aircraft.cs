@@ -147,9 +147,12 @@ internal class Aircraft : IDisposable
                 this.emitterType = aAircraft.emitterType;
             }
 
-            // Squawk and tslc have no valid flag and are always overwritten, so a report without a
-            // squawk resets it to 0xFFFF.
-            this.squack = aAircraft.squack;
+            // Squawk has no valid flag: 0xFFFF marks a report without one, which keeps the stored
+            // squawk. tslc is always overwritten.
+            if (aAircraft.squack != 0xFFFF)
+            {
+                this.squack = aAircraft.squack;
+            }
             this.tslc = aAircraft.tslc;
 
             return true;

@@ -74,9 +74,10 @@ public class MainFormTests
         Assert.Contains("ADSB_VEHICLE 4CA7E1 RYR4821", log.Text);
         Assert.Equal(new[] { "4CA7E1", "A1B2C3" }, h.Icaos());
         DataGridViewRow row = h.Get<DataGridView>("aircraftDGV").Rows[1];
-        // The altitude comes from the last report, the call sign stays from the first.
+        // The altitude comes from the last report, the call sign and squawk stay from the first.
         Assert.Equal("3060", row.Cells[4].Value);
         Assert.Equal("UAL123", row.Cells[8].Value);
+        Assert.Equal(1200, ((Aircraft)h.Get<System.Collections.SortedList>("aircraftList").GetByIndex(1)).squack);
     }
 
     [Fact]
