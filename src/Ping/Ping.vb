@@ -112,6 +112,7 @@ Public Class Ping
             If Not keyTest Is Nothing AndAlso keyTest.GetValue(value) Is Nothing = False Then
                 retVal = CStr(keyTest.GetValue(value))
             End If
+            If Not keyTest Is Nothing Then keyTest.Close()
         Catch ex As Exception
 
         End Try
