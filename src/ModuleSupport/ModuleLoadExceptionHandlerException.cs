@@ -41,11 +41,11 @@ namespace ModuleSupport
         public override string ToString()
         {
             // Missing parts print as empty strings so formatting never hits a null.
-            var text = InnerException != null ? InnerException.ToString() : string.Empty;
-            var text2 = NestedException != null ? NestedException.ToString() : string.Empty;
+            var innerText = InnerException != null ? InnerException.ToString() : string.Empty;
+            var nestedText = NestedException != null ? NestedException.ToString() : string.Empty;
             return string.Format(
                 formatString,
-                GetType(), (Message != null) ? Message : string.Empty, (text != null) ? text : string.Empty, (text2 != null) ? text2 : string.Empty);
+                GetType(), (Message != null) ? Message : string.Empty, (innerText != null) ? innerText : string.Empty, (nestedText != null) ? nestedText : string.Empty);
         }
 
         /// <summary>
