@@ -69,11 +69,7 @@ namespace briroNex
             // blocking it.
             if (this.logTextBox.InvokeRequired)
             {
-                SetTextDelegate method = new SetTextDelegate(this.addLogMessage);
-                this.logTextBox.BeginInvoke(method, new object[]
-                {
-                message
-                });
+                this.logTextBox.BeginInvoke(new SetTextDelegate(this.addLogMessage), new object[] { message });
             }
             else
             {
@@ -94,9 +90,8 @@ namespace briroNex
         {
             if (this.logTextBox.InvokeRequired)
             {
-                ClearLogDelegate method = new ClearLogDelegate(this.clearLog);
                 // Unlike addLogMessage this waits for the UI thread to finish clearing.
-                this.Invoke(method);
+                this.Invoke(new ClearLogDelegate(this.clearLog));
             }
             else
             {
@@ -133,7 +128,7 @@ namespace briroNex
             if (aircraft.validLatLog)
             {
                 // Position is stored as degrees times 10^7, e.g. 356128210 shows as 35.612821.
-                result.Cells[2].Value = string.Format("{0}", (double)aircraft.latitude / 10000000.0);
+                result.Cells[2].Value = string.Format("{0}", aircraft.latitude / 10000000.0);
             }
             else
             {
@@ -141,7 +136,7 @@ namespace briroNex
             }
             if (aircraft.validLatLog)
             {
-                result.Cells[3].Value = string.Format("{0}", (double)aircraft.longitude / 10000000.0);
+                result.Cells[3].Value = string.Format("{0}", aircraft.longitude / 10000000.0);
             }
             else
             {
@@ -203,10 +198,7 @@ namespace briroNex
         {
             if (this.aircraftDGV.InvokeRequired)
             {
-                this.aircraftDGV.BeginInvoke(new AircraftMessageDelegate(this.processAircraft), new object[]
-                {
-                aircraft
-                });
+                this.aircraftDGV.BeginInvoke(new AircraftMessageDelegate(this.processAircraft), new object[] { aircraft });
                 return;
             }
             Aircraft? known = (Aircraft?)this.aircraftList[aircraft];
@@ -228,16 +220,16 @@ namespace briroNex
 
         private void startButton_Click(object sender, EventArgs e)
         {
-            string text = this.comComboBox.Text;
+            string portName = this.comComboBox.Text;
             // A null or empty name falls through to the message below without trying to open a
             // port.
-            if (text != null)
+            if (portName != null)
             {
-                if (text.Length != 0)
+                if (portName.Length != 0)
                 {
-                    bool flag = this.communicator.startCommunication(text);
-                    this.addLogMessage(string.Format("Start Communication {0}\r\n", flag));
-                    if (flag)
+                    bool started = this.communicator.startCommunication(portName);
+                    this.addLogMessage(string.Format("Start Communication {0}\r\n", started));
+                    if (started)
                     {
                         this.stopButton.Enabled = true;
                         this.startButton.Enabled = false;
@@ -248,7 +240,7 @@ namespace briroNex
                         this.stopButton.Enabled = false;
                         this.startButton.Enabled = true;
                         this.comComboBox.Enabled = true;
-                        MessageBox.Show(string.Format("Unable to connect to serial Port {0}!", text), "Serial port connection failed!");
+                        MessageBox.Show(string.Format("Unable to connect to serial Port {0}!", portName), "Serial port connection failed!");
                     }
                     // Returning here skips the empty-name handling that follows.
                     return;
@@ -264,8 +256,8 @@ namespace briroNex
         {
             // Buttons are reset whatever stopCommunication returns, so the user can always start
             // again.
-            bool flag = this.communicator.stopCommunication();
-            this.addLogMessage(string.Format("Stop Communication {0}\r\n", flag));
+            bool stopped = this.communicator.stopCommunication();
+            this.addLogMessage(string.Format("Stop Communication {0}\r\n", stopped));
             this.stopButton.Enabled = false;
             this.startButton.Enabled = true;
             this.comComboBox.Enabled = true;
@@ -277,8 +269,7 @@ namespace briroNex
             // while the message box is shown.
             if (this.stopButton.InvokeRequired)
             {
-                MainForm.ReceivedPingDisconnectDelegate method = new MainForm.ReceivedPingDisconnectDelegate(this.receivedPingDisconnect);
-                this.stopButton.BeginInvoke(method);
+                this.stopButton.BeginInvoke(new ReceivedPingDisconnectDelegate(this.receivedPingDisconnect));
             }
             else
             {
@@ -298,7 +289,7 @@ namespace briroNex
 
         private void connectButton_Click(object sender, EventArgs e)
         {
-            bool flag = false;
+            bool connected = false;
             try
             {
                 int tcpPort = Convert.ToInt32(this.portTextBox.Text);
@@ -310,7 +301,7 @@ namespace briroNex
                 }
                 else if (this.vrsReceiver.connect("localhost", tcpPort, 0))
                 {
-                    flag = true;
+                    connected = true;
                 }
                 else
                 {
@@ -331,7 +322,7 @@ namespace briroNex
             }
             // Only a successful connect enables Disconnect; every failure path leaves Connect
             // available.
-            if (flag)
+            if (connected)
             {
                 this.disconnectButton.Enabled = true;
                 this.connectButton.Enabled = false;
@@ -357,8 +348,7 @@ namespace briroNex
             // Same thread rule as receivedPingDisconnect, for the server connection.
             if (this.disconnectButton.InvokeRequired)
             {
-                MainForm.ReceivedDisconnectDelegate method = new MainForm.ReceivedDisconnectDelegate(this.receivedDisconnect);
-                this.disconnectButton.BeginInvoke(method);
+                this.disconnectButton.BeginInvoke(new ReceivedDisconnectDelegate(this.receivedDisconnect));
             }
             else
             {
@@ -377,8 +367,8 @@ namespace briroNex
             if (this.vrsReceiver.isConnected())
             {
                 Aircraft aircraft = new Aircraft();
-                // 1193046 + 0..2 gives three consecutive addresses.
-                aircraft.ICAO = (uint)(1193046 + MainForm.testIcaoOffset);
+                // 0x123456 + 0..2 gives three consecutive addresses.
+                aircraft.ICAO = (uint)(0x123456 + MainForm.testIcaoOffset);
                 MainForm.testIcaoOffset = (MainForm.testIcaoOffset + 1) % 3;
                 aircraft.validCallsign = true;
                 aircraft.callSign = "Y5KJ5F82";
@@ -393,14 +383,10 @@ namespace briroNex
                 aircraft.validHeading = true;
                 aircraft.heading = (ushort)MainForm.testHeading;
                 MainForm.testHeading = (MainForm.testHeading + 2000u) % 36000u;
-                // The do-while runs the body exactly 100 times, since num starts above zero.
-                uint num = 100u;
-                do
+                for (int i = 0; i < 100; i++)
                 {
                     this.vrsReceiver.addAircraftToQueue(aircraft);
-                    num -= 1u;
                 }
-                while (num > 0u);
             }
         }
 
