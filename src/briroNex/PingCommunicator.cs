@@ -6,7 +6,7 @@ using System.Threading;
 
 namespace briroNex;
 
-internal partial class PingCommunicator : IDisposable
+internal class PingCommunicator : IDisposable
 {
     public DataMessageDelegate? dataMessageDelegate;
     public AircraftMessageDelegate? aircraftMessageDelegate;

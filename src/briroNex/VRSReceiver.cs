@@ -5,7 +5,7 @@ using System.Threading;
 
 namespace briroNex;
 
-internal partial class VRSReceiver
+internal class VRSReceiver
 {
     private bool isServer;
     private string? host;
@@ -111,13 +111,9 @@ internal partial class VRSReceiver
     /// </summary>
     public void clearQueue()
     {
-        byte[]? item = null;
-        if (!dataQueue.IsEmpty)
+        while (!dataQueue.IsEmpty)
         {
-            do
-            {
-                dataQueue.TryDequeue(out item);
-            } while (!dataQueue.IsEmpty);
+            dataQueue.TryDequeue(out _);
         }
     }
 
